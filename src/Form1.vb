@@ -1167,8 +1167,8 @@ Public Class Form1
             Dim Ent As New System.IO.StreamReader(RutaPartida)  'Leer la información del archivo
             Partida = Ent.ReadToEnd
             Ent.Close()
-            ' Drops the line break that WriteLine added in GuardaPartida.
-            Partida = Strings.Left(Partida, Partida.Length - 2)
+            ' Drops the line break that WriteLine added in GuardaPartida (CR LF or LF alone).
+            Partida = Partida.TrimEnd(ControlChars.Cr, ControlChars.Lf)
         Else
             MsgBox("No se encuentra ninguna partida guardada", MsgBoxStyle.Exclamation, "¡Atención!")
             Exit Sub
@@ -1220,6 +1220,8 @@ Public Class Form1
             Pos1 = Pos2 + 1
             Pos2 = InStr(Pos1, Partida, ";")
         End While
+        CurActivo = LAct(0)             'La bola que maneja el jugador es la primera de la lista
+        CurControl = Activos(2, CurActivo)
         PintaFijas()
         PintaActivos()
         TBPuntos.Text = Puntos & " puntos Fase " & Fase
