@@ -36,9 +36,9 @@ Partial Class DlgPuntos
         '
         'LBPuntos
         '
-        Me.LBPuntos.Location = New System.Drawing.Point(5, 5)
+        Me.LBPuntos.Location = New System.Drawing.Point(5, 3)
         Me.LBPuntos.Name = "LBPuntos"
-        Me.LBPuntos.Size = New System.Drawing.Size(200, 15)
+        Me.LBPuntos.Size = New System.Drawing.Size(200, 19)
         Me.LBPuntos.TabIndex = 0
         Me.LBPuntos.Text = "&Puntuación obtenida"
         Me.LBPuntos.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -55,9 +55,9 @@ Partial Class DlgPuntos
         '
         'LBNombre
         '
-        Me.LBNombre.Location = New System.Drawing.Point(5, 51)
+        Me.LBNombre.Location = New System.Drawing.Point(5, 49)
         Me.LBNombre.Name = "LBNombre"
-        Me.LBNombre.Size = New System.Drawing.Size(200, 15)
+        Me.LBNombre.Size = New System.Drawing.Size(200, 19)
         Me.LBNombre.TabIndex = 2
         Me.LBNombre.Text = "&Nombre"
         Me.LBNombre.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -74,9 +74,9 @@ Partial Class DlgPuntos
         '
         'LBUbicacion
         '
-        Me.LBUbicacion.Location = New System.Drawing.Point(5, 97)
+        Me.LBUbicacion.Location = New System.Drawing.Point(5, 95)
         Me.LBUbicacion.Name = "LBUbicacion"
-        Me.LBUbicacion.Size = New System.Drawing.Size(200, 15)
+        Me.LBUbicacion.Size = New System.Drawing.Size(200, 19)
         Me.LBUbicacion.TabIndex = 4
         Me.LBUbicacion.Text = "&Ubicación (Opcional)"
         Me.LBUbicacion.TextAlign = System.Drawing.ContentAlignment.TopCenter
@@ -123,7 +123,7 @@ Partial Class DlgPuntos
         'DlgPuntos
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 20.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(204, 185)
         Me.ControlBox = False
         Me.Controls.Add(Me.CBCancelar)

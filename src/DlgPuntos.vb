@@ -3,6 +3,8 @@ Public Class DlgPuntos
     Private Musica, soni As IrrKlang.ISound
 
     Private Sub DlgPuntos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono recomputes the client area of this dialog when it is shown, so it is set again here.
+        Me.ClientSize = New Size(204, 185)
         'Configuraciones de sonidos
         Engine = New IrrKlang.ISoundEngine
         Musica = Engine.Play2D("Sonidos\ambler.mp3", True, False, IrrKlang.StreamMode.NoStreaming, True)

@@ -17,7 +17,9 @@ Public Class PruebasJuego
             Assert.InRange(Tab(C, 0), 1, 7)
             Assert.True(F.Controls("Bola" & C + 1).Visible)
             Assert.Equal(540, F.Controls("Bola" & C + 1).Top)
+            Assert.InRange(F.Controls("Bola" & C + 1).Bottom, 0, F.ClientSize.Height)
         Next
+        Assert.InRange(F.TBPuntos.Bottom, 0, F.ClientSize.Height)
         Assert.False(F.Timer1.Enabled)
         Dim Oye = Oido(F)
         For Each Sonido In {"Fase.wav", "N1.wav", "Pausa1.wav", "Color" & Activos(3, 1) & ".wav"}
