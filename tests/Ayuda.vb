@@ -58,6 +58,22 @@ Module Ayuda
     End Function
 
     ''' <summary>
+    ''' Contesta Nombre al InputBox en cuanto se abre: en Mono es un formulario más de
+    ''' Application.OpenForms, con su TextBox y su AcceptButton. Hay que parar el reloj que devuelve.
+    ''' </summary>
+    Function ContestaInputBox(ByVal Nombre As String) As Timer
+        Dim Reloj As New Timer With {.Interval = 50}
+        AddHandler Reloj.Tick, Sub()
+                                   For Each Caja In Application.OpenForms.OfType(Of Form)().Where(Function(V) V.AcceptButton IsNot Nothing).ToList()
+                                       Caja.Controls.OfType(Of TextBox)().First().Text = Nombre
+                                       Caja.AcceptButton.PerformClick()
+                                   Next
+                               End Sub
+        Reloj.Start()
+        Return Reloj
+    End Function
+
+    ''' <summary>
     ''' Cierra la partida sin puntos, para que no pida un nombre.
     ''' </summary>
     Sub Cierra(ByVal F As Form1)

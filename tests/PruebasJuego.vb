@@ -166,6 +166,26 @@ Public Class PruebasJuego
     End Sub
 
     <Fact>
+    Sub UnRécordPideElNombreYEntraEnLaTablaDesplazandoLasMásBajas()
+        Dim Tabla = GPuntuaciones, Nombres = GNombres
+        Dim Reloj = ContestaInputBox("Ana")
+        Try
+            GPuntuaciones = {100, 200, 300, 400, 500, 600, 700}
+            GNombres = {"A", "B", "C", "D", "E", "F", "G"}
+            Dim F = Partida()
+            PuedeEnviar = False
+            PonCampo(F, "Puntos", 250L)
+            Tecla(F, Keys.Escape)
+            Assert.Equal({200L, 250L, 300L, 400L, 500L, 600L, 700L}, GPuntuaciones)
+            Assert.Equal({"B", "Ana", "C", "D", "E", "F", "G"}, GNombres)
+        Finally
+            Reloj.Stop()
+            GPuntuaciones = Tabla
+            GNombres = Nombres
+        End Try
+    End Sub
+
+    <Fact>
     Sub UnaBolaQueLlegaAUnaColumnaLlenaQuitaLaVida()
         Dim F = Partida()
         Dim Tab(,) As Integer = Campo(F, "Tab"), Activos(,) As Integer = Campo(F, "Activos")
