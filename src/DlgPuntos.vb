@@ -3,7 +3,7 @@ Public Class DlgPuntos
     Private Musica, soni As IrrKlang.ISound
 
     Private Sub DlgPuntos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Mono recomputes the client area of this dialog when it is shown, so it is set again here.
+        'Mono vuelve a calcular el área de cliente de este diálogo al mostrarlo, por eso se fija aquí otra vez
         Me.ClientSize = New Size(204, 185)
         'Configuraciones de sonidos
         Engine = New IrrKlang.ISoundEngine

@@ -1167,7 +1167,7 @@ Public Class Form1
             Dim Ent As New System.IO.StreamReader(RutaPartida)  'Leer la información del archivo
             Partida = Ent.ReadToEnd
             Ent.Close()
-            ' Drops the line break that WriteLine added in GuardaPartida (CR LF or LF alone).
+            'Quita el salto de línea que WriteLine añadió en GuardaPartida (CR LF o solo LF)
             Partida = Partida.TrimEnd(ControlChars.Cr, ControlChars.Lf)
         Else
             MsgBox("No se encuentra ninguna partida guardada", MsgBoxStyle.Exclamation, "¡Atención!")
