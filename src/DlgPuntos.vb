@@ -36,7 +36,7 @@ Public Class DlgPuntos
             Exit Sub
         End If
 
-        If Me.TBUbicacion.Text <> "" Then Nombre = Nombre + " (" + Trim(Me.TBUbicacion.Text) + ")"
+        If Trim(Me.TBUbicacion.Text) <> "" Then Nombre = Nombre + " (" + Trim(Me.TBUbicacion.Text) + ")"
         Leer("Conectando...")
 
         'Obtenemos una respuesta del servidor

@@ -460,7 +460,7 @@ Public Class Form1
                         ' becomes audible.
                         SoniB = Engine(NumSoni(CurActivo)).Play2D("Sonidos\bajada.wav", False, True, IrrKlang.StreamMode.NoStreaming, True)
                         NumBajada = NumSoni(CurActivo)
-                        Gradúa(Activos(0, CurActivo), Activos(1, CurActivo), SoniB.Pan, SoniB.Volume)
+                        Gradúa(Activos(0, BA), Activos(1, BA), SoniB.Pan, SoniB.Volume)
                         SoniB.Paused = False
                         Timer1.Enabled = False
                         BajaBola(Activos(0, BA), Activos(1, BA))
@@ -489,6 +489,7 @@ Public Class Form1
                                 GEntran &= Letras(Activos(3, BA))
                                 Tab(Activos(0, BA), Activos(1, BA)) = Activos(3, BA)
                                 Me.Controls("MBola" & Activos(2, BA)).Top = 0
+                                Soni(Activos(2, BA)).Stop()
                                 LAct.Remove(BA)
                                 Activos(2, BA) = 0
                             End If
@@ -777,6 +778,8 @@ Public Class Form1
         Static X As Integer
         Static Y As Integer
         Static Relleno As String = ""
+        ' A tick that finds Timer1 stopped comes during a pause (Ctrl+P), which stays on.
+        Dim Seguir As Boolean = Timer1.Enabled Or BX > -1
         Timer2.Enabled = False
         Timer1.Enabled = False
         If BX > -1 Then
@@ -788,13 +791,13 @@ Public Class Form1
             PintaFijas()
         End If
         ' The ball stops on row 0 or on top of another ball. Either way a crash sound is queued,
-        ' Timer1 resumes and matches are checked from the resting cell.
+        ' Timer1 resumes unless paused, and matches are checked from the resting cell.
         If Y <= 0 Then
             Relleno &= "2 "
             ColChoques.Add(X)
             NumChoques += 1
             Timer2.Enabled = False
-            Timer1.Enabled = True
+            Timer1.Enabled = Seguir
             PintaFijas()
             If Y = 0 Then Check(X, Y)
             Exit Sub
@@ -804,7 +807,7 @@ Public Class Form1
             ColChoques.Add(X)
             NumChoques += 1
             Timer2.Enabled = False
-            Timer1.Enabled = True
+            Timer1.Enabled = Seguir
             PintaFijas()
             Check(X, Y)
             Exit Sub
@@ -818,7 +821,7 @@ Public Class Form1
         YChecked = Y
 
         Timer2.Enabled = True
-        Timer1.Enabled = True
+        Timer1.Enabled = Seguir
 
     End Sub
 
@@ -881,8 +884,9 @@ Public Class Form1
         Dim Y As Integer = 0
         For X = 0 To 6
             If ColMovidas(X) > -1 Then
+                Dim Desde As Integer = ColMovidas(X)
                 ColMovidas(X) = -1
-                For Y = ColMovidas(X) To 10
+                For Y = Desde To 10
                     Dim aA, A As Integer  'Inicializar la matriz copia
                     For aA = 0 To 6
                         For A = 0 To 29
@@ -952,6 +956,8 @@ Public Class Form1
         End If
         NumChoques = 0          'Variable compartida por los dos timers. La usa el 1, incremetando su valor al mismo tiempo que agrega una explosión a la cola. El 3 la usa para ver si hay alguna explosión sin sonar
         NumExplosiones = 0      'Variable compartida por los dos timers. La usa el 1, incremetando su valor al mismo tiempo que agrega un choque a la cola. El 3 la usa para ver si hay algún choque sin sonar
+        ColChoques.Clear()
+        ColExplosiones.Clear()
         ColCualquiera.Add("Pausa0.wav")
         Timer1.Enabled = True
         Timer3.Enabled = True
@@ -1029,9 +1035,9 @@ Public Class Form1
             End If
         End If
         Dim Alfa As Integer = 4 + (Fase - 1) \ 2
-        ' A new colour is added on odd phases. Those, and every phase once the colours are capped,
-        ' speed the game up instead.
-        If Fase Mod 2 = 0 And Alfa <= UBound(Colores) Then
+        ' A new colour is added on odd phases. Even phases, and every phase once the colours are
+        ' capped, speed the game up instead.
+        If Fase Mod 2 = 1 And Alfa <= UBound(Colores) Then
             ColCualquiera.Add("mas0.wav")
         Else
             ' Integer rounding: 35 becomes 32 (31.5), then 29.
@@ -1066,6 +1072,7 @@ Public Class Form1
                 ColColores.RemoveAt(0)
                 Exit Sub
             End If
+            Exit Sub
         End If
         If ColCualquiera.Count > 0 Then
             If (SoniCual Is Nothing = True) OrElse (SoniCual.Finished = True) Then
@@ -1226,16 +1233,18 @@ Public Class Form1
         PintaActivos()
         TBPuntos.Text = Puntos & " puntos Fase " & Fase
 
-        ' Only slots without a sound object get their looping sound started. The loaded game stays
-        ' paused until Ctrl+P.
+        ' Slots without a playing sound get their looping sound started, and the sounds of slots
+        ' the loaded game does not use are stopped. The loaded game stays paused until Ctrl+P.
         For I = 0 To 15                 'Iniciar todas las bolas que estén activas
             If Activos(2, I) > 0 Then
                 B = Activos(2, I)
-                If Soni(B) Is Nothing = True Then
+                If Soni(B) Is Nothing = True OrElse Soni(B).Finished = True Then
                     Soni(B) = Engine(B).Play2D("Sonidos\r4.wav", True, False, IrrKlang.StreamMode.NoStreaming, True)
                     Gradúa(Activos(0, I), Activos(1, I), Soni(B).Pan, Soni(B).Volume)
                 End If
 
+            ElseIf Soni(I) Is Nothing = False Then
+                Soni(I).Stop()
             End If
         Next
         ColCualquiera.Add("Fase.wav")

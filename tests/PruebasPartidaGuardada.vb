@@ -16,11 +16,20 @@ Public Class PruebasPartidaGuardada
         Dim Texto = IO.File.ReadAllText(Ruta)
         Assert.DoesNotContain(";", Texto)
         Assert.False(PuedeEnviar)
+        ' Mientras, la bola 1 cae y la 2 sigue bajando: al cargar suena la 1 y calla la 2.
+        Tecla(F, Keys.Control Or Keys.P)
+        Llama(F, "NuevaBola")
+        Tecla(F, Keys.Space)
+        Cae(F)
+        Tecla(F, Keys.Control Or Keys.P)
         Tab(3, 2) = 6
         PonCampo(F, "Puntos", 2000L)
         Llama(F, "AbrePartida")
         Assert.Equal(Guardado, Campo(F, "Tab"))
         Assert.Equal("1500 puntos Fase 2", F.TBPuntos.Text)
+        Dim Soni() As IrrKlang.ISound = Campo(F, "Soni")
+        Assert.False(Soni(1).Finished)
+        Assert.True(Soni(2).Finished)
         Cierra(F)
     End Sub
 
