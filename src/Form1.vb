@@ -1058,7 +1058,7 @@ Public Class Form1
     Private Sub Timer4_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer4.Tick
         If ColColores.Count > 0 Then
             If (SoniCol Is Nothing = True) OrElse (SoniCol.Finished = True) Then
-                ' After starting a colour it returns, so ColCualquiera waits until the colour
+                ' While colours are queued it returns, so ColCualquiera waits until the colour
                 ' queue is empty.
                 SoniCol = Engine(15).Play2D("Sonidos\" & ColColores(0), False, True)    'No provoca cambio de engine
                 If PosColores.Count > 0 Then
@@ -1070,7 +1070,6 @@ Public Class Form1
                 End If
                 SoniCol.Paused = False
                 ColColores.RemoveAt(0)
-                Exit Sub
             End If
             Exit Sub
         End If
