@@ -372,13 +372,13 @@ Public Class Form1
         Next
         ' Number of colours in play: phase 1 gives 4, phase 3 gives 5, and from phase 17 on it is
         ' capped at 12, the last index of Colores.
-        Dim Alfa As Integer = 4 + (Fase - 1) \ 2
-        If Alfa > UBound(Colores) Then Alfa = UBound(Colores)
-        Dim Col As Integer = 1 + Int(Rnd() * Alfa)
+        Dim NumColores As Integer = 4 + (Fase - 1) \ 2
+        If NumColores > UBound(Colores) Then NumColores = UBound(Colores)
+        Dim Color As Integer = 1 + Int(Rnd() * NumColores)
         Activos(0, ActualCrea) = 2 * (1 + Int(Rnd() * 3)) - 1         'Columna activa de la bola: 1, 3 o 5
         Activos(1, ActualCrea) = 30                 'Fila activa de la bola
         Activos(2, ActualCrea) = ActualCrea                    'Número de bola del conjunto de controles de activos, cambia de activo a fijo
-        Activos(3, ActualCrea) = Col             'Número de bola de color
+        Activos(3, ActualCrea) = Color             'Número de bola de color
         LAct.Add(ActualCrea)
         GSalen &= Letras(Activos(3, ActualCrea))
         CurActivo = LAct(0)
@@ -887,10 +887,10 @@ Public Class Form1
                 Dim Desde As Integer = ColMovidas(X)
                 ColMovidas(X) = -1
                 For Y = Desde To 10
-                    Dim aA, A As Integer  'Inicializar la matriz copia
-                    For aA = 0 To 6
-                        For A = 0 To 29
-                            Copia(aA, A) = Tab(aA, A)
+                    Dim C, F As Integer  'Inicializar la matriz copia
+                    For C = 0 To 6
+                        For F = 0 To 29
+                            Copia(C, F) = Tab(C, F)
                         Next
                     Next
 
@@ -904,9 +904,9 @@ Public Class Form1
 
                     End If
 
-                    For aA = 0 To 6
-                        For A = 0 To 29
-                            Copia(aA, A) = 0
+                    For C = 0 To 6
+                        For F = 0 To 29
+                            Copia(C, F) = 0
                         Next
                     Next
                 Next
@@ -928,11 +928,11 @@ Public Class Form1
         Timer2.Enabled = False
         Timer3.Enabled = False
         Timer4.Enabled = False
-        Dim Alfa As Integer = 4 + (Fase - 1) \ 2
-        If Alfa > UBound(Colores) Then Alfa = UBound(Colores)
+        Dim NumColores As Integer = 4 + (Fase - 1) \ 2
+        If NumColores > UBound(Colores) Then NumColores = UBound(Colores)
         For I = 0 To 15                         'Dar una nueva coloración a las bolas en juego
             If Activos(2, I) > 0 Then
-                Activos(3, I) = 1 + Int(Rnd() * Alfa)
+                Activos(3, I) = 1 + Int(Rnd() * NumColores)
                 Me.Controls("MBola" & Activos(2, I)).BackColor = Colores(Activos(3, I))
                 Me.Controls("MBola" & Activos(2, I)).Text = Letras(Activos(3, I))
                 Activos(1, I) += 10
@@ -971,16 +971,16 @@ Public Class Form1
     ''' ByRef, so Visual Basic writes the results back into the sound when the call returns.
     ''' </summary>
     Private Sub Gradúa(ByVal PX As Integer, ByVal PY As Integer, ByRef PBalance As Single, ByRef PVolumen As Single)     'PX,PY : coordenadas de la bola activa
-        Dim Angle, Cat1 As Double
+        Dim Distancia, Cat1 As Double
         ' Rows below 10 are treated as row 10.
         If PY < 10 Then PY = 10
         ' Distance from the point (column 3, row 11). The guard below avoids dividing by zero when
         ' the ball is exactly there.
-        Angle = Math.Sqrt((PX - 3) ^ 2 + (PY - 11) ^ 2)
-        If Angle = 0 Then
+        Distancia = Math.Sqrt((PX - 3) ^ 2 + (PY - 11) ^ 2)
+        If Distancia = 0 Then
             Cat1 = 0
         Else
-            Cat1 = (PX - 3) / Angle
+            Cat1 = (PX - 3) / Distancia
         End If
         Cat1 = Math.Abs(Cat1)
         ' Cat1 is the horizontal share of that distance, so a ball straight above column 3 pans to
@@ -1027,17 +1027,17 @@ Public Class Form1
             ColCualquiera.Add("N20y.wav")
             ColCualquiera.Add("N" & Fase - 20 & ".wav")
         ElseIf Fase < 60 Then           'Para 30, 40, y 50
-            Dim Fase2 = Fase Mod 10
-            ColCualquiera.Add("N" & Fase - Fase2 & ".wav")
-            If Fase2 > 0 Then
+            Dim Unidades = Fase Mod 10
+            ColCualquiera.Add("N" & Fase - Unidades & ".wav")
+            If Unidades > 0 Then
                 ColCualquiera.Add("Ny.wav")
-                ColCualquiera.Add("N" & Fase2 & ".wav")
+                ColCualquiera.Add("N" & Unidades & ".wav")
             End If
         End If
-        Dim Alfa As Integer = 4 + (Fase - 1) \ 2
+        Dim NumColores As Integer = 4 + (Fase - 1) \ 2
         ' A new colour is added on odd phases. Even phases, and every phase once the colours are
         ' capped, speed the game up instead.
-        If Fase Mod 2 = 1 And Alfa <= UBound(Colores) Then
+        If Fase Mod 2 = 1 And NumColores <= UBound(Colores) Then
             ColCualquiera.Add("mas0.wav")
         Else
             ' Integer rounding: 35 becomes 32 (31.5), then 29.
