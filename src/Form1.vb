@@ -449,7 +449,7 @@ Public Class Form1
                     If Activos(1, BA) <= 10 Then
                         Timer1.Enabled = False
                         GEntran &= Letras(Activos(3, BA))
-                        If Tab(Activos(0, BA), Activos(1, BA) - 0) > 0 Then
+                        If Tab(Activos(0, BA), Activos(1, BA)) > 0 Then
                             QuitaVida()
                             Exit Sub
                         End If
@@ -588,8 +588,7 @@ Public Class Form1
         Next
 
         BUnidas = 0
-        ' The 1 converts to True for Inicial.
-        CuentaUnidas(CX, CY, 0, 1)
+        CuentaUnidas(CX, CY, 0, True)
         If BUnidas > 2 Then
             ' Three or more joined balls score. Example: 3 give 500 and 5 give 1500.
             Puntos += (BUnidas - 2) * 500       '17/1/11
@@ -995,7 +994,7 @@ Public Class Form1
     ''' <summary>
     ''' Returns the first sound slot that is empty or finished, or 5 if all 16 are busy.
     ''' </summary>
-    Private Function Libre() As Integer        'Devuelve un objeto iKlang libre para atribuirle un sonido. Si todos estén ocupados, devuelve el 5
+    Private Function Libre() As Integer        'Devuelve un objeto irrKlang libre para atribuirle un sonido. Si todos estén ocupados, devuelve el 5
         Dim Result As Integer = -1
         Dim Obj As Integer
         For Obj = 0 To 15
